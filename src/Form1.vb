@@ -140,7 +140,20 @@ Public Class Form1
 
     'file changed event
     Public Sub OnChanged(ByVal source As Object, ByVal e As FileSystemEventArgs)
-
+        Try
+            If chkSilentMode.Checked = True Then
+                WriteSilentLog("File Changed: " & e.FullPath & " " & Now.ToString)
+            Else
+                If Me.InvokeRequired Then
+                    Dim d As New updatetextbox(AddressOf updateTextboxHandler)
+                    Me.Invoke(d, New Object() {"File Changed: " & e.FullPath & " " & Now.ToString & vbNewLine})
+                Else
+                    updateTextboxHandler("File Changed: " & e.FullPath & " " & Now.ToString & vbNewLine)
+                End If
+            End If
+        Catch ex As Exception
+            Throw ex
+        End Try
     End Sub
 
     'file created event
