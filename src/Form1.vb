@@ -45,9 +45,10 @@ Public Class Form1
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         Try
             'show the dialog
-            fbdBrowserFolders.ShowDialog()
-            'set the folder selected to the textbox
-            txtFolderToWatch.Text = fbdBrowserFolders.SelectedPath.ToString
+            If fbdBrowserFolders.ShowDialog() = DialogResult.OK Then
+                'set the folder selected to the textbox
+                txtFolderToWatch.Text = fbdBrowserFolders.SelectedPath.ToString
+            End If
         Catch ex As Exception
             Throw ex
         End Try
@@ -78,7 +79,7 @@ Public Class Form1
     'start watching the folders
     Private Sub StartFileSystemWatcher()
 
-        ' Any exception raised while setting up is discarded here. Because the button toggles come
+        ' Any exception raised while setting up is shown here. Because the button toggles come
         ' last, a failure part way leaves Start enabled and Stop disabled.
         Try
             'check that a fodler has actually been selected
@@ -119,7 +120,7 @@ Public Class Form1
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Folder Not Watched", MessageBoxButtons.OK)
         End Try
     End Sub
 
@@ -279,8 +280,8 @@ Public Class Form1
 
     ''' <summary>
     ''' The watcher that raised this event is replaced by a new instance. The WithEvents field moves
-    ''' this handler to it. Errors are swallowed, and an empty folder box shows the warning instead
-    ''' of starting.
+    ''' this handler to it. A failed start shows its error, and an empty folder box shows the warning
+    ''' instead of starting.
     ''' </summary>
     Private Sub myfswFileWatcher_NetworkPathAvailable(ByVal Message As String) Handles myfswFileWatcher.NetworkPathAvailable
         Try

@@ -88,9 +88,9 @@ Public Class Form1Tests
         Assert.True(ClosesDialog("No Folder Set", AddressOf form.btnStart.PerformClick))
         Assert.True(form.btnStart.Enabled)
         Assert.False(form.btnStop.Enabled)
-        'a folder that is not there is refused without the warning
+        'a folder that is not there is refused with the error
         Open(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()))
-        Assert.False(ClosesDialog("No Folder Set", AddressOf form.btnStart.PerformClick))
+        Assert.True(ClosesDialog("Folder Not Watched", AddressOf form.btnStart.PerformClick))
         Assert.True(form.btnStart.Enabled)
         Assert.False(form.btnStop.Enabled)
     End Sub
