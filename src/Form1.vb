@@ -47,7 +47,7 @@ Public Class Form1
             'show the dialog
             If fbdBrowserFolders.ShowDialog() = DialogResult.OK Then
                 'set the folder selected to the textbox
-                txtFolderToWatch.Text = fbdBrowserFolders.SelectedPath.ToString
+                txtFolderToWatch.Text = fbdBrowserFolders.SelectedPath
             End If
         Catch ex As Exception
             Throw ex
@@ -252,7 +252,7 @@ Public Class Form1
         swLogWriter.BaseStream.Seek(0, SeekOrigin.End)
         ' OpenOrCreate starts at position 0. The seek to the end above makes this append instead
         ' of overwriting earlier entries.
-        swLogWriter.WriteLine(strTexttoWrite.ToString)
+        swLogWriter.WriteLine(strTexttoWrite)
 
         'close the log file
         swLogWriter.Close()
@@ -271,7 +271,7 @@ Public Class Form1
 
     'delegate used to update the text box should the events be called from a thread that 
     'was not the main application thread
-    Private Delegate Sub updatetextbox(ByVal newLabel As String)
+    Private Delegate Sub updatetextbox(ByVal TextboxText As String)
 
     'code used to update the log function
     Private Sub updateTextboxHandler(ByVal TextboxText As String)
