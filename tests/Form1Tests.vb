@@ -53,7 +53,7 @@ Public Class Form1Tests
                                      If f.Text = title Then
                                          seen = True
                                          tmr.Stop()
-                                         CType(f.AcceptButton, Button).PerformClick()
+                                         f.AcceptButton.PerformClick()
                                      End If
                                  Next
                              End Sub
